@@ -75,7 +75,7 @@ Friend Class clsSendableCheckSum
 
         ' The stamp is a short date string, so only whole days count and it is parsed with the
         ' current culture.
-        If DateDiff(DateInterval.Day, GetSetting(NAME, "Settings", "CHKSUM", ""), Now) >= DaysFreq Then
+        If DateDiff(DateInterval.Day, CDate(GetSetting(NAME, "Settings", "CHKSUM", "")), Now) >= DaysFreq Then
             Return True
         End If
 

@@ -1,0 +1,19 @@
+Imports AIUploadClLib.Renranor.DallanorNET.Client
+Imports Xunit
+
+Public Class SettingsTests
+
+    <Fact>
+    Public Sub ValuesSetBeforeALaterConstructionAreKeptAndAnUnknownKeyThrows()
+        Dim s As New clsSettings
+        s("ClientID") = 42
+        s("DaysFreq") = -1
+        Dim again As New clsSettings
+        Assert.Equal(42, clsSettings.GetValue("ClientID"))
+        Assert.Equal(-1, clsSettings.GetValue("DaysFreq"))
+        Assert.Equal("", clsSettings.GetValue("Tel"))
+        Assert.Throws(Of KeyNotFoundException)(Function() clsSettings.GetValue("NoSuchKey"))
+        again.Dispose()
+    End Sub
+
+End Class
