@@ -120,7 +120,7 @@ Friend Class clsSendableCheckSum
             Case clsSendableBase.eTransType.eVendorTransPurchases
                 ' Purchases count only accounts-payable history rows.
                 sql = "SELECT {0} As UID, InventoryItemHistory.ID AS tSTAMP FROM lnflag INNER JOIN {1} "
-                sql = String.Format(sql, "InventoryItemHistory.ID", " InventoryItemHistory ON InventoryItemHistory.ID = LNFlag.ID" & " WHERE (TransNote = 'Accounts Payable' or AP = True) AND lnflag.type = " & CType(Type, Int32).ToString)
+                sql = String.Format(sql, "InventoryItemHistory.ID", " InventoryItemHistory ON InventoryItemHistory.ID = LNFlag.ID" & " WHERE (TransNote = 'Accounts Payable' or AP = 1) AND lnflag.type = " & CType(Type, Int32).ToString)
                 sql &= String.Format(" AND LNFlag.ID Between {0} AND {1}", StartCnt, EndCnt)
 
             Case clsSendableBase.eTransType.eCustomer
@@ -220,7 +220,7 @@ Friend Class clsSendableCheckSum
             Dim dr As SqlDataReader = cmd.ExecuteReader
 
             Do While dr.Read
-                CheckSum += Nx(Of Integer)(dr, 0)
+                CheckSum += CLng(Nx(Of Object)(dr, 0))
             Loop
 
             dr.Close()

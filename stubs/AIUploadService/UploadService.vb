@@ -19,6 +19,7 @@ Public Class ClientStore
     Public ReadOnly Items As New Dictionary(Of Integer, Dictionary(Of Long, List(Of Object)))
     ''' <summary>The ClientInfoSettings of the last SendClientSettings.</summary>
     Public Info As Object
+    Friend ClientID As Long
 
     Friend Function OfType(type As Integer) As Dictionary(Of Long, List(Of Object))
         If Not Items.ContainsKey(type) Then Items(type) = New Dictionary(Of Long, List(Of Object))
@@ -50,12 +51,18 @@ Public Class UploadService
             Throw New FaultException("Unknown client or wrong UID")
         End If
         Console.WriteLine("{0} client {1}: {2}", op, clientID, what)
-        If Not Clients.ContainsKey(clientID) Then Clients(clientID) = New ClientStore
+        If Not Clients.ContainsKey(clientID) Then Clients(clientID) = New ClientStore With {.ClientID = clientID}
         Return Clients(clientID)
     End Function
 
-    ''' <summary>Replaces what the client holds for each id sent with the records sent now.</summary>
+    ''' <summary>
+    ''' Replaces what the client holds for each id sent with the records sent now. A batch that the
+    ''' client's settings don't allow (UploadEnabled, UploadGL, UploadVendorTrans) is answered False
+    ''' and not kept.
+    ''' </summary>
     Private Function Keep(store As ClientStore, type As Integer, records As IEnumerable(Of KeyValuePair(Of Long, Object))) As Boolean
+        Dim s = Settings(store.ClientID)
+        If Not If(type = 7, s.UploadGL, If(type >= 2 AndAlso type <= 4, s.UploadEnabled, s.UploadVendorTrans)) Then Return False
         For Each g In records.GroupBy(Function(r) r.Key)
             store.OfType(type)(g.Key) = g.Select(Function(r) r.Value).ToList
         Next
@@ -131,10 +138,11 @@ Public Class UploadService
     ''' <summary>Each line carries its type (0, 1, 9 or 10) and is kept under its TransactionID.</summary>
     Private Function SendVendorTrans(ClientID As Long, TransList() As VendorTrans, oI As UID) As Boolean Implements IAIUpload.SendVendorTrans
         Dim store = Check(ClientID, oI, "SendVendorTrans", TransList.Length & " item(s)")
+        Dim ok = True
         For Each t In TransList.GroupBy(Function(x) x.TransactionType)
-            Keep(store, t.Key, t.Select(Function(x) KV(x.TransactionID, x)))
+            ok = Keep(store, t.Key, t.Select(Function(x) KV(x.TransactionID, x))) And ok
         Next
-        Return True
+        Return ok
     End Function
 
     Private Sub SendCleanUp(ClientID As Long, lstChkSum() As CleanUp, oI As UID) Implements IAIUpload.SendCleanUp
