@@ -1,6 +1,7 @@
 Imports AIUploadClLib.Renranor.DallanorNET.Client
 Imports Xunit
 
+<Collection("Upload")>
 Public Class SettingsTests
 
     <Fact>

@@ -33,6 +33,8 @@ Public Class UploadService
 
     Private ReadOnly _settingsFile As String
     Public ReadOnly Clients As New Dictionary(Of Long, ClientStore)
+    ''' <summary>Where each call is logged (the console when run from the command line).</summary>
+    Friend Log As IO.TextWriter = IO.TextWriter.Null
 
     Public Sub New(settingsFile As String)
         _settingsFile = settingsFile
@@ -47,10 +49,10 @@ Public Class UploadService
     Private Function Check(clientID As Long, oI As UID, op As String, what As String) As ClientStore
         Dim c = Entry(clientID)
         If c Is Nothing OrElse oI Is Nothing OrElse oI.ID <> clientID.ToString OrElse oI.ID2 <> c.@Tel Then
-            Console.WriteLine("{0} client {1}: refused", op, clientID)
+            Log.WriteLine("{0} client {1}: refused", op, clientID)
             Throw New FaultException("Unknown client or wrong UID")
         End If
-        Console.WriteLine("{0} client {1}: {2}", op, clientID, what)
+        Log.WriteLine("{0} client {1}: {2}", op, clientID, what)
         If Not Clients.ContainsKey(clientID) Then Clients(clientID) = New ClientStore With {.ClientID = clientID}
         Return Clients(clientID)
     End Function
@@ -199,7 +201,8 @@ Public Class UploadServiceHost
             Environment.Exit(2)
         End If
         Dim file = If(args.Length > 1, args(1), IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "clients.xml"))
-        Using New UploadServiceHost(args(0), file)
+        Using host As New UploadServiceHost(args(0), file)
+            host.Service.Log = Console.Out
             Console.WriteLine("Upload service listening on {0} (clients from {1})", args(0), file)
             Thread.Sleep(Timeout.Infinite)
         End Using
