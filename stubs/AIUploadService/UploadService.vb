@@ -1,8 +1,9 @@
 ' Stand-in for the WCF upload service that part B (002_AIUploadClLib) uploads to, which can't be had
 ' here. It hosts IAIUpload, compiled from the library's own contract files, with a customBinding
 ' (binaryMessageEncoding over httpTransport) on a loopback address, keeps per client what each
-' call sent, answers the client settings from a settings file (clients.xml) and answers the
-' checksum calls from what it holds, totalled the way clsSendableCheckSum totals each type.
+' call sent (a batch its settings don't allow is answered False, a call whose UID is not the client's
+' id and telephone is refused), answers the client settings from a settings file (clients.xml) and
+' the checksum calls from what it holds, totalled the way clsSendableCheckSum totals each type.
 Imports System.ServiceModel
 Imports System.ServiceModel.Channels
 Imports System.Threading
