@@ -20,6 +20,8 @@ Friend Class Shop
     Private ReadOnly _host As AIUploadClLib.UploadServiceHost
     Private ReadOnly _conn As String
     Private ReadOnly _settings As New clsSettings
+    ''' <summary>The user's checksum stamp, put back on Dispose.</summary>
+    Private ReadOnly _stamp As String = GetSetting("LANKARNET", "Settings", "CHKSUM", "")
     Public ReadOnly Statuses As New List(Of String)
     ''' <summary>Called with each status during a Send, e.g. to change the service's settings midway.</summary>
     Public OnStatus As Action(Of String)
@@ -110,6 +112,11 @@ Friend Class Shop
 
     Public Sub Dispose() Implements IDisposable.Dispose
         _settings.Dispose()
+        If _stamp <> "" Then
+            SaveSetting("LANKARNET", "Settings", "CHKSUM", _stamp)
+        ElseIf GetSetting("LANKARNET", "Settings", "CHKSUM", "") <> "" Then
+            DeleteSetting("LANKARNET", "Settings", "CHKSUM")
+        End If
         _host.Dispose()
         _sql.Stop()
         SqlConnection.ClearAllPools()
