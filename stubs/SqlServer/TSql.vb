@@ -1,3 +1,4 @@
+' Part of the stand-in for the shop's SQL Server (see TdsServer.vb): no real SQL Server can be had here.
 Imports System.Globalization
 Imports System.Text.RegularExpressions
 Imports Mono.Data.Sqlite
