@@ -87,7 +87,10 @@ Friend Class clsSendableCheckSum
     ''' again.
     ''' </summary>
     Private Sub checkMismatched(ByVal lstCS As List(Of Renranor.DallanorNET.AIUploadSVC.CheckSum), ByVal StartCnt As Int64, ByVal EndCnt As Int64, ByVal Type As clsSendableBase.eTransType)
-        Dim HashSet As IEnumerable(Of Renranor.DallanorNET.AIUploadSVC.CheckSum) = getHashSet(getCheckSumReader(Type, StartCnt, EndCnt))
+        Dim HashSet As IEnumerable(Of Renranor.DallanorNET.AIUploadSVC.CheckSum)
+        Using Reader As IDataReader = getCheckSumReader(Type, StartCnt, EndCnt)
+            HashSet = getHashSet(Reader)
+        End Using
 
         ' Except and HashSet rely on CheckSum's Equals and GetHashCode, so that type decides what
         ' counts as a mismatch.
@@ -155,8 +158,8 @@ Friend Class clsSendableCheckSum
                 Throw New Exception("Unknown Type Passed")
         End Select
 
-        ' The returned reader stays open on conn after the command is disposed. It must be read to
-        ' the end before another command uses the connection.
+        ' The returned reader stays open on conn after the command is disposed. The caller reads it
+        ' to the end and closes it before another command uses the connection.
         Using cmd As New SqlClient.SqlCommand(sql, conn)
             Return cmd.ExecuteReader
 
@@ -217,13 +220,13 @@ Friend Class clsSendableCheckSum
         Dim CheckSum As Int64 = 0
 
         Using cmd As New SqlCommand(sql, conn)
-            Dim dr As SqlDataReader = cmd.ExecuteReader
+            Using dr As SqlDataReader = cmd.ExecuteReader
 
-            Do While dr.Read
-                CheckSum += CLng(Nx(Of Object)(dr, 0))
-            Loop
+                Do While dr.Read
+                    CheckSum += CLng(Nx(Of Object)(dr, 0))
+                Loop
 
-            dr.Close()
+            End Using
 
             Return CheckSum
 

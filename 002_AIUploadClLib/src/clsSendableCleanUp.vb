@@ -43,8 +43,10 @@ Friend Class clsSendableCleanUp
 
                     ' Flags are removed only after the service accepts the list, so a failed send
                     ' keeps them for the next run.
-                    SendDeleted(lstCount)
-                    Return lstCount.Select(Function(f) f.Type <> 0).Count
+                    ' SendDeleted clears the list it is given, so it gets a copy and lstCount keeps
+                    ' the entries to count.
+                    SendDeleted(lstCount.ToList)
+                    Return lstCount.Where(Function(f) f.Type <> 0).Count
                 Else
                     Return 0
                 End If

@@ -260,53 +260,54 @@ Friend Class clsSendableRepairOrder
             cmd.Connection = conn
             cmd.CommandText = GetRODetialsSQL(RepairOrderType)
             cmd.Parameters.AddWithValue("@ID", RepairOrderID)
-            Dim oReader = cmd.ExecuteReader()
-            While oReader.Read
-                Dim rv As New Renranor.DallanorNET.AIUploadSVC.RODetail
+            Using oReader = cmd.ExecuteReader()
+                While oReader.Read
+                    Dim rv As New Renranor.DallanorNET.AIUploadSVC.RODetail
 
-                With rv
-                    .ROID = roid
-                    ' Decimal rounding to 4 places uses banker's rounding by default: 1.23456
-                    ' becomes 1.2346, and 1.00005 becomes 1.0000.
-                    .QTY = Math.Round(CDec(Nx(Of Double)(oReader, 0)), 4)
-                    .Hrs = Math.Round(CDec(Nx(Of Double)(oReader, 1)), 4)
-                    .Description = Nx(oReader, 2)
-                    .PartsEa = Math.Round(CDec(Nx(Of Double)(oReader, 3)), 4)
-                    .Labour = Math.Round(CDec(Nx(Of Double)(oReader, 4)), 4)
-                    .TX = Nx(oReader, 5)
-                    .C = Nx(Of Int16)(oReader, 6)
-                    .OK = Nx(oReader, 7)
-                    .Needed = Nx(oReader, 8)
-                    .Skip = Nx(oReader, 9)
-                    .MechuserID = Nx(oReader, 10)
-                    .Total = Math.Round(CDec(Nx(Of Double)(oReader, 11)), 4)
-                    .LineNum = Nx(Of Int16)(oReader, 12)
-                    .TotalParts = Math.Round(CDec(Nx(Of Double)(oReader, 15)), 4)
-                    .TotalPartsDo = Math.Round(CDec(Nx(Of Double)(oReader, 16)), 4)
-                    .TotalLabDo = Math.Round(CDec(Nx(Of Double)(oReader, 17)), 4)
-                    .InvID = Nx(Of Int32)(oReader, 18)
-                    .SupID = Nx(Of Int32)(oReader, 19)
-                    .DiscountParts = Math.Round(CDec(Nx(Of Double)(oReader, 20)), 4)
-                    .DiscountLab = Math.Round(CDec(Nx(Of Double)(oReader, 21)), 4)
-                    .DiscountPartPer = Math.Round(CDec(Nx(Of Double)(oReader, 22)), 4)
-                    .DiscountLabPer = Math.Round(CDec(Nx(Of Double)(oReader, 23)), 4)
-                    .SalesClass = Nx(oReader, 24)
+                    With rv
+                        .ROID = roid
+                        ' Decimal rounding to 4 places uses banker's rounding by default: 1.23456
+                        ' becomes 1.2346, and 1.00005 becomes 1.0000.
+                        .QTY = Math.Round(CDec(Nx(Of Double)(oReader, 0)), 4)
+                        .Hrs = Math.Round(CDec(Nx(Of Double)(oReader, 1)), 4)
+                        .Description = Nx(oReader, 2)
+                        .PartsEa = Math.Round(CDec(Nx(Of Double)(oReader, 3)), 4)
+                        .Labour = Math.Round(CDec(Nx(Of Double)(oReader, 4)), 4)
+                        .TX = Nx(oReader, 5)
+                        .C = Nx(Of Int16)(oReader, 6)
+                        .OK = Nx(oReader, 7)
+                        .Needed = Nx(oReader, 8)
+                        .Skip = Nx(oReader, 9)
+                        .MechuserID = Nx(oReader, 10)
+                        .Total = Math.Round(CDec(Nx(Of Double)(oReader, 11)), 4)
+                        .LineNum = Nx(Of Int16)(oReader, 12)
+                        .TotalParts = Math.Round(CDec(Nx(Of Double)(oReader, 15)), 4)
+                        .TotalPartsDo = Math.Round(CDec(Nx(Of Double)(oReader, 16)), 4)
+                        .TotalLabDo = Math.Round(CDec(Nx(Of Double)(oReader, 17)), 4)
+                        .InvID = Nx(Of Int32)(oReader, 18)
+                        .SupID = Nx(Of Int32)(oReader, 19)
+                        .DiscountParts = Math.Round(CDec(Nx(Of Double)(oReader, 20)), 4)
+                        .DiscountLab = Math.Round(CDec(Nx(Of Double)(oReader, 21)), 4)
+                        .DiscountPartPer = Math.Round(CDec(Nx(Of Double)(oReader, 22)), 4)
+                        .DiscountLabPer = Math.Round(CDec(Nx(Of Double)(oReader, 23)), 4)
+                        .SalesClass = Nx(oReader, 24)
 
-                    ' Rows with presetpkg 1 and presetheader 0 are sent with hours, prices, Total
-                    ' and TotalParts set to zero. QTY, discounts and the Do totals keep their read
-                    ' values.
-                    If (Nx(Of Int16)(oReader, 13) = 1) And (Nx(Of Int16)(oReader, 14) = 0) Then
-                        .Hrs = 0
-                        .PartsEa = 0
-                        .Labour = 0
-                        .Total = 0
-                        .TotalParts = 0
-                    End If
-                End With
-                RODetailsList.Add(rv)
-            End While
-            ' The reader must be closed before the next command on conn opens its own.
-            oReader.Close()
+                        ' Rows with presetpkg 1 and presetheader 0 are sent with hours, prices, Total
+                        ' and TotalParts set to zero. QTY, discounts and the Do totals keep their read
+                        ' values.
+                        If (Nx(Of Int16)(oReader, 13) = 1) And (Nx(Of Int16)(oReader, 14) = 0) Then
+                            .Hrs = 0
+                            .PartsEa = 0
+                            .Labour = 0
+                            .Total = 0
+                            .TotalParts = 0
+                        End If
+                    End With
+                    RODetailsList.Add(rv)
+                End While
+                ' The reader must be closed before the next command on conn opens its own, so End
+                ' Using closes it, also after an error.
+            End Using
         End Using
         Return RODetailsList
     End Function
@@ -320,18 +321,18 @@ Friend Class clsSendableRepairOrder
         Dim strSQL As String = "SELECT trandate, payment, type FROM wopaymentadv WHERE from1 like 'WO%' AND id = @id"
         Using cmd As New SqlClient.SqlCommand(strSQL, conn)
             cmd.Parameters.AddWithValue("@id", woid)
-            Dim payReader = cmd.ExecuteReader()
-            While payReader.Read
-                Dim rop As New Renranor.DallanorNET.AIUploadSVC.ROPayment()
-                With rop
-                    .Client_ROID = roid
-                    .TranDate = AsSQLDate(Nx(Of Date)(payReader, 0)).ToString("MM/dd/yyyy")
-                    .Payment = Math.Round(CDec(Nx(Of Double)(payReader, 1)), 2)
-                    .Paytype = Nx(payReader, 2)
-                End With
-                ROPayList.Add(rop)
-            End While
-            payReader.Close()
+            Using payReader = cmd.ExecuteReader()
+                While payReader.Read
+                    Dim rop As New Renranor.DallanorNET.AIUploadSVC.ROPayment()
+                    With rop
+                        .Client_ROID = roid
+                        .TranDate = AsSQLDate(Nx(Of Date)(payReader, 0)).ToString("MM/dd/yyyy")
+                        .Payment = Math.Round(CDec(Nx(Of Double)(payReader, 1)), 2)
+                        .Paytype = Nx(payReader, 2)
+                    End With
+                    ROPayList.Add(rop)
+                End While
+            End Using
         End Using
         Return ROPayList
     End Function

@@ -51,7 +51,8 @@ Friend Class clsSendableVendorTransSales
   Public Overrides Function ReaderSQL() As String
     Dim sql As New StringBuilder
 
-    sql.Append("SELECT TOP 500 ")
+    ' WITH TIES ends the batch only after the whole repair order that holds its 500th row.
+    sql.Append("SELECT TOP 500 WITH TIES ")
     sql.Append(" w.latestDate as TransDate,")
     ' The literal matches eVendorTransSales and the LNFlag.Type = 0 filter below. The flag is
     ' keyed on roid, so one flag covers every part of a repair order.
@@ -134,7 +135,8 @@ Friend Class clsSendableVendorTransSalesCredits
   Public Overrides Function ReaderSQL() As String
     Dim sql As New StringBuilder
 
-    sql.Append(" SELECT TOP 500  ")
+    ' Flagged by roid like the sales, so the batch also ends after a whole repair order.
+    sql.Append(" SELECT TOP 500 WITH TIES  ")
     sql.Append(" w.latestDate as TransDate, ")
     sql.Append(" 9 as TransactionType, ")
     sql.Append(" w.roid as TransactionID, ")

@@ -42,7 +42,10 @@ Public Class JobTests
             shop.Query("DELETE FROM customer WHERE cusid = 2")
             shop.Query("DELETE FROM vehicle WHERE vehid = 2")
             shop.Query("DELETE FROM invwotrans WHERE woid = 11")
+            shop.Statuses.Clear()
             shop.Send()
+            ' The two deleted records count, so this Send ends with the clean-up.
+            Assert.DoesNotContain("Starting GL Extract", shop.Statuses)
             Assert.Equal({1L}, shop.HeldIDs(3))
             Assert.Equal({1L}, shop.Flags(3))
             Assert.Equal({1L}, shop.HeldIDs(4))

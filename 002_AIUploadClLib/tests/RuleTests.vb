@@ -48,6 +48,20 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub ARepairOrderWhosePartLinesCrossTheBatchLimitIsSentWhole()
+        Using shop As New Shop
+            shop.Query("INSERT INTO wo (roid, vehid, cusid, estid, woid, invoiceid, credid, tstamp, purged) VALUES (2, 1, 1, 0, 12, 22, 0, 32, 0)")
+            For line = 1 To 500
+                shop.Query("INSERT INTO woparts (woid, invoiceid, qty, description, partsea, invinvid, invhitemid, linenum) VALUES (12, 22, 1, 'Brake pads', 80, 1, @p0, @p1)", 600 + line, line)
+                shop.Query("INSERT INTO invwotrans VALUES (@p0, 12, 1, 40, 10, 1, 1, 5)", 600 + line)
+            Next
+            shop.Send(6)
+            Assert.Equal(500, shop.Held(0)(2).Count)
+            Assert.Equal(500, shop.Held(9)(2).Count)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CleanUpRemovesFlagsOnlyAfterTheServiceTookThem()
         Using shop As New Shop
             shop.Send(3)

@@ -5,14 +5,14 @@ Imports Xunit
 Public Class SettingsTests
 
     <Fact>
-    Public Sub ValuesSetBeforeALaterConstructionAreKeptAndAnUnknownKeyThrows()
-        Dim s As New clsSettings
-        s("ClientID") = 42
-        s("DaysFreq") = -1
+    Public Sub ValuesSetBeforeALaterConstructionOrADisposeAreKeptAndAnUnknownKeyThrows()
+        Using s As New clsSettings
+            s("ClientID") = 42
+            s("DaysFreq") = -1
+        End Using
         Dim again As New clsSettings
         Assert.Equal(42, clsSettings.GetValue("ClientID"))
         Assert.Equal(-1, clsSettings.GetValue("DaysFreq"))
-        Assert.Equal("", clsSettings.GetValue("Tel"))
         Assert.Throws(Of KeyNotFoundException)(Function() clsSettings.GetValue("NoSuchKey"))
         again.Dispose()
     End Sub

@@ -28,7 +28,7 @@ Friend Module TSql
 
     ''' <summary>
     ''' Rewrites one statement for SQLite: [names], the select item form [alias] = expression,
-    ''' TOP n, + between strings, isnull, format (a .NET format string, see NetFormat), convert(int, x)
+    ''' TOP n (WITH TIES), + between strings, isnull, format (a .NET format string, see NetFormat), convert(int, x)
     ''' and left(x, n). items gets the statement's select items (as rewritten) for Columns.
     ''' </summary>
     Function ToSqlite(stmt As String, db As SqliteConnection, ByRef items As List(Of String)) As String
@@ -44,7 +44,15 @@ Friend Module TSql
             s = s.Substring(0, start) & String.Join(",", items) & s.Substring([end])
         End If
         Dim top = Regex.Match(s, "^(\s*select\s+(?:distinct\s+)?)top\s+(\d+)\s", RegexOptions.IgnoreCase)
-        If top.Success Then s = top.Groups(1).Value & s.Substring(top.Length) & " LIMIT " & top.Groups(2).Value
+        ' TOP n WITH TIES ... FROM ... WHERE ... ORDER BY column: the rows up to the column's value in row n.
+        Dim ties = Regex.Match(s, "^(\s*select\s+(?:distinct\s+)?)top\s+(\d+)\s+with\s+ties\s(.*?)(\sfrom\s.*)\swhere\s(.*)\sorder\s+by\s+([\w.""]+)\s*$", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+        If ties.Success Then
+            Dim k = ties.Groups(6).Value
+            s = String.Format("{0}{1}{2} WHERE ({3}) AND {4} <= ifnull((SELECT {4}{2} WHERE {3} ORDER BY {4} LIMIT 1 OFFSET {5}), {4}) ORDER BY {4}",
+                              ties.Groups(1).Value, ties.Groups(3).Value, ties.Groups(4).Value, ties.Groups(5).Value, k, CInt(ties.Groups(2).Value) - 1)
+        ElseIf top.Success Then
+            s = top.Groups(1).Value & s.Substring(top.Length) & " LIMIT " & top.Groups(2).Value
+        End If
         s = Regex.Replace(s, "\bisnull\s*\(", "ifnull(", RegexOptions.IgnoreCase)
         s = Regex.Replace(s, "\bformat\s*\(", "netformat(", RegexOptions.IgnoreCase)
         s = Regex.Replace(s, "\bconvert\s*\(\s*int\s*,\s*([^()]+?)\s*\)", "CAST($1 AS INTEGER)", RegexOptions.IgnoreCase)
@@ -75,7 +83,7 @@ Friend Module TSql
 
     ''' <summary>The items of a statement's (first) select list, split at top-level commas, and where the list starts and ends.</summary>
     Private Function SelectItems(s As String, ByRef start As Integer, ByRef [end] As Integer) As List(Of String)
-        Dim head = Regex.Match(s, "^\s*select\s+(distinct\s+)?(top\s+\d+\s+)?", RegexOptions.IgnoreCase)
+        Dim head = Regex.Match(s, "^\s*select\s+(distinct\s+)?(top\s+\d+\s+(with\s+ties\s+)?)?", RegexOptions.IgnoreCase)
         If Not head.Success Then Return Nothing
         start = head.Length
         Dim items As New List(Of String)

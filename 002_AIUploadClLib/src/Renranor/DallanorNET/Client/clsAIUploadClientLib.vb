@@ -52,8 +52,8 @@ Namespace Renranor.DallanorNET.Client
         Protected Overridable Sub Dispose(disposing As Boolean)
             If Not Me.disposedValue Then
                 If disposing Then
-                    ' This clears the shared dictionary for every holder, not only this instance.
-                    dicSettings.Clear()
+                    ' The dictionary is shared, so disposing one holder leaves the values for
+                    ' clsAIUploadClientLib and every other holder.
                 End If
 
             End If
@@ -159,7 +159,7 @@ Namespace Renranor.DallanorNET.Client
 
                 End If
             Finally
-                conn.Close()
+                If Not conn Is Nothing Then conn.Close()
                 RaiseEvent StatusChanged("Extract Complete", False)
             End Try
 
