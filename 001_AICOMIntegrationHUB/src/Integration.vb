@@ -292,6 +292,10 @@ Public Class Integration
     Protected Overridable Sub Dispose(ByVal disposing As Boolean)
         If Not Me.disposedValue Then
             If disposing Then
+                ' The hub's viewer is closed and disposed and the provider dropped, as when the hub
+                ' closes.
+                CloseCatalog()
+                AIIntegration = Nothing
             End If
         End If
         Me.disposedValue = True
