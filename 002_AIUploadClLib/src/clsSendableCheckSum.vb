@@ -168,7 +168,6 @@ Friend Class clsSendableCheckSum
     End Function
 
     Private Function getHashSet(ByVal Reader As IDataReader) As IEnumerable(Of Renranor.DallanorNET.AIUploadSVC.CheckSum)
-        Dim tmp As New Renranor.DallanorNET.AIUploadSVC.CheckSum
         Dim hashCheckSum As HashSet(Of Renranor.DallanorNET.AIUploadSVC.CheckSum) = New HashSet(Of Renranor.DallanorNET.AIUploadSVC.CheckSum)
         Do While Reader.Read
             ' A null checksum is stored as 0. Duplicate entries collapse into one.

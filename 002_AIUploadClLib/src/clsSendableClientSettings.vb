@@ -55,9 +55,9 @@ Friend Class clsSendableClientSettings
         Using cmd As New SqlCommand(sql, conn)
             ' A missing key or NULL gives an empty string, so CarFax counts as disabled. The match
             ' ignores case.
-            Dim OnlyBase As String = Convert.ToString(cmd.ExecuteScalar)
+            Dim keyValue As String = Convert.ToString(cmd.ExecuteScalar)
 
-            Return OnlyBase.ToUpper.Equals("TRUE")
+            Return keyValue.ToUpper.Equals("TRUE")
         End Using
 
     End Function

@@ -202,7 +202,7 @@ Friend Class clsSendableRepairOrder
     End Function
 
 
-    Private Function GetRODetialsSQL(ByVal RepairOrderType As ROTYPE) As String
+    Private Function GetRODetailsSQL(ByVal RepairOrderType As ROTYPE) As String
         Dim strSQL As New Text.StringBuilder
         strSQL.Append("SELECT qty ")
         strSQL.Append(", hrs")
@@ -258,7 +258,7 @@ Friend Class clsSendableRepairOrder
         End If
         Using cmd As New SqlClient.SqlCommand
             cmd.Connection = conn
-            cmd.CommandText = GetRODetialsSQL(RepairOrderType)
+            cmd.CommandText = GetRODetailsSQL(RepairOrderType)
             cmd.Parameters.AddWithValue("@ID", RepairOrderID)
             Using oReader = cmd.ExecuteReader()
                 While oReader.Read

@@ -300,8 +300,8 @@ Namespace Renranor.DallanorNET.Client
 
             Dim cmd As New SqlCommand(SourceObj.ReaderSQL, conn)
             Dim dr As SqlDataReader
-            Dim fakSQL As SqlCommand
-            Dim iDs As Long
+            Dim flagSQL As SqlCommand
+            Dim id As Long
 
             Using cmd
 
@@ -318,14 +318,14 @@ Namespace Renranor.DallanorNET.Client
                         ' Records are flagged in LNFlag only after Send reports success.
                         If SourceObj.Send(wcfClient, dr, _clientID) Then
 
-                            fakSQL = New SqlCommand("INSERT INTO LNFlag (ID, Type, Status) Values (@ID, @Type, 'True')", conn)
-                            For Each iDs In SourceObj.IDs
+                            flagSQL = New SqlCommand("INSERT INTO LNFlag (ID, Type, Status) Values (@ID, @Type, 'True')", conn)
+                            For Each id In SourceObj.IDs
                                 ' Parameters are cleared after each insert so the same names can
                                 ' be added again on the next pass.
-                                fakSQL.Parameters.AddWithValue("@ID", iDs)
-                                fakSQL.Parameters.AddWithValue("@Type", SourceObj.TransType)
-                                fakSQL.ExecuteNonQuery()
-                                fakSQL.Parameters.Clear()
+                                flagSQL.Parameters.AddWithValue("@ID", id)
+                                flagSQL.Parameters.AddWithValue("@Type", SourceObj.TransType)
+                                flagSQL.ExecuteNonQuery()
+                                flagSQL.Parameters.Clear()
                             Next
 
                             ' UBound gives the last index, so three IDs (UBound 2) report "3 items
