@@ -3,7 +3,7 @@ Imports System.Xml.Linq
 Namespace Encoding
 
     ''' <summary>Settings as XML: &lt;Settings&gt;&lt;Setting Name="…"&gt;value&lt;/Setting&gt;…&lt;/Settings&gt;.</summary>
-    Public Class SettingsEndcodingStrategryXML
+    Public Class SettingsEncodingStrategyXML
         Implements ISettingsEncodingStrategy
 
         Public Function Decode(ByVal stream As IO.Stream) As IntegrationSettings Implements ISettingsEncodingStrategy.Decode

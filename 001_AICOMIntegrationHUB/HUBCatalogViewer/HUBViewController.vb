@@ -30,11 +30,11 @@ Public Class HUBViewController
             AddHandler View.btnStockCheck.Click, AddressOf StockCheck_Click
             AddHandler View.btnValidate.Click, AddressOf Validate_Click
             AddHandler View.btnPlaceOrder.Click, AddressOf PlaceOrder_Click
-            AddHandler View.btnExportPartsToRO.Click, Sub() Ask("Export", Sub() RaiseEvent ExportPartsToRepairOrder(ExportLines(False, "repair order")))
-            AddHandler View.btnExportLabourToRO.Click, Sub() Ask("Export", Sub() RaiseEvent ExportLabourToRepairOrder(ExportLines(True, "repair order")))
-            AddHandler View.btnExportPartsToInventory.Click, Sub() Ask("Export", Sub() RaiseEvent ExportPartsToInventory(ExportLines(False, "inventory")))
-            AddHandler View.btnShowCatalog.Click, Sub() Ask("Show catalogue", Sub() RaiseEvent ShowIntegrationCatalogClick())
-            AddHandler View.btnCloseCatalog.Click, Sub() Ask("Close catalogue", Sub() RaiseEvent CloseIntegrationCatalogClick())
+            AddHandler View.btnExportPartsToRO.Click, Sub() RunOrShowFailure("Export", Sub() RaiseEvent ExportPartsToRepairOrder(ExportLines(False, "repair order")))
+            AddHandler View.btnExportLabourToRO.Click, Sub() RunOrShowFailure("Export", Sub() RaiseEvent ExportLabourToRepairOrder(ExportLines(True, "repair order")))
+            AddHandler View.btnExportPartsToInventory.Click, Sub() RunOrShowFailure("Export", Sub() RaiseEvent ExportPartsToInventory(ExportLines(False, "inventory")))
+            AddHandler View.btnShowCatalog.Click, Sub() RunOrShowFailure("Show catalogue", Sub() RaiseEvent ShowIntegrationCatalogClick())
+            AddHandler View.btnCloseCatalog.Click, Sub() RunOrShowFailure("Close catalogue", Sub() RaiseEvent CloseIntegrationCatalogClick())
         ElseIf View.Mode <> mode Then
             ' Order lines and exported lines do not mix: a change of mode starts an empty grid.
             View.ClearLines()
@@ -97,7 +97,7 @@ Public Class HUBViewController
     End Sub
 
     ''' <summary>Runs a button's work; a failure is shown in the status line, not thrown into the host's message loop.</summary>
-    Private Sub Ask(ByVal what As String, ByVal work As Action)
+    Private Sub RunOrShowFailure(ByVal what As String, ByVal work As Action)
         Try
             work()
         Catch ex As Exception
@@ -120,7 +120,7 @@ Public Class HUBViewController
     End Function
 
     Private Sub StockCheck_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Ask("Stock check", Sub()
+        RunOrShowFailure("Stock check", Sub()
                                Dim request As New StockCheckRequest With {.Lines = Parts()}
                                Dim response As StockCheckResponse = Nothing
                                RaiseEvent PlaceStockCheck(request, response)
@@ -131,7 +131,7 @@ Public Class HUBViewController
     End Sub
 
     Private Sub Validate_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Ask("Validation", Sub()
+        RunOrShowFailure("Validation", Sub()
                               Dim response As ValidateOrderResponse = Nothing
                               RaiseEvent ValidateOrder(New PlaceOrderRequest With {.Lines = Parts()}, response)
                               If response Is Nothing Then Return
@@ -140,7 +140,7 @@ Public Class HUBViewController
     End Sub
 
     Private Sub PlaceOrder_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Ask("Order", Sub()
+        RunOrShowFailure("Order", Sub()
                          Dim response As PlaceOrderResponse = Nothing
                          RaiseEvent PlaceOrderRequest(New PlaceOrderRequest With {.Lines = Parts()}, response)
                          If response Is Nothing Then Return

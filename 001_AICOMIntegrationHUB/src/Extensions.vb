@@ -29,17 +29,17 @@ Public Module Extensions
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(settings))
     End Function
 
-    ''' <summary>The same XML as SettingsEndcodingStrategryXML writes, as text for the host to keep.</summary>
+    ''' <summary>The same XML as SettingsEncodingStrategyXML writes, as text for the host to keep.</summary>
     <Extension()>
     Public Function SettingsToString(ByVal settings As IntegrationSettings) As String
         Using stream As New IO.MemoryStream
-            Call New Encoding.SettingsEndcodingStrategryXML().Encode(settings, stream)
+            Call New Encoding.SettingsEncodingStrategyXML().Encode(settings, stream)
             Return System.Text.Encoding.UTF8.GetString(stream.ToArray()).TrimStart(ChrW(&HFEFF))
         End Using
     End Function
 
     <Extension()>
-    Public Function ToCOMProviderAssemply(ByVal integration As IntegrationProvider.IntegrationAssembly) As AIOICOM_REF.ProviderAssembly
+    Public Function ToCOMProviderAssembly(ByVal integration As IntegrationProvider.IntegrationAssembly) As AIOICOM_REF.ProviderAssembly
         Return New AIOICOM_REF.ProviderAssembly With {.AssemblyName = integration.AssemblyName, .AssemblyFactoryName = integration.FactoryName, .Description = integration.Description}
     End Function
 

@@ -118,11 +118,9 @@ Public Class Integration
     End Sub
     'Function - Check for stock for this line - part.
     Public Function StockCheck(ByVal PlaceStockCheckRequest As AIOICOM_REF.PlaceStockCheckRequest) As AIOICOM_REF.PlaceStockCheckResponse
-        Dim respose As AIOnlineOrdering.Messages.StockCheckResponse = Nothing
         ' The COM request is converted to the provider's message type and the reply back to the
         ' COM type.
-        respose = AIIntegration.StockCheck(PlaceStockCheckRequest.ToDTOStockCheckRequest())
-        Return respose.ToCOMStockCheckResponse()
+        Return AIIntegration.StockCheck(PlaceStockCheckRequest.ToDTOStockCheckRequest()).ToCOMStockCheckResponse()
     End Function
     'Sub - Order Request for a few parts.
     Public Sub PlaceOrder(ByVal orderrequest As AIOICOM_REF.PlaceOrderRequest, Optional ByVal owner As Object = Nothing)
@@ -159,7 +157,7 @@ Public Class Integration
         Catch ex As Exception
             ' Errors from the provider's settings dialog are shown to the user and not passed back
             ' to the COM caller.
-            MsgBox(ex.Message.ToString())
+            MsgBox(ex.Message)
             Exit Sub
         End Try
     End Sub
@@ -171,7 +169,7 @@ Public Class Integration
         If Not settingsCOM.Value Is Nothing Then
             stream = settingsCOM.Value.SettingsToStream()
         End If
-        Dim settingRequest As New SettingsRequest(stream, New SettingsEndcodingStrategryXML())
+        Dim settingRequest As New SettingsRequest(stream, New SettingsEncodingStrategyXML())
         ' The provider is picked by its assembly name and factory name.
         AIIntegration = IntegrationProvider.getIntegration(settingsCOM.ProviderAssembly.AssemblyName, settingsCOM.ProviderAssembly.AssemblyFactoryName, settingRequest)
     End Sub
@@ -181,7 +179,7 @@ Public Class Integration
         Dim ComList As New AIOICOM_REF.SetIntegrationProviderAssemblies
 
         For Each obj As IntegrationProvider.IntegrationAssembly In IntegrationList
-            ComList.Add(obj.ToCOMProviderAssemply)
+            ComList.Add(obj.ToCOMProviderAssembly)
         Next
         Return ComList
     End Function
