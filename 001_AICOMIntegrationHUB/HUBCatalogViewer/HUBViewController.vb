@@ -121,30 +121,30 @@ Public Class HUBViewController
 
     Private Sub StockCheck_Click(ByVal sender As Object, ByVal e As EventArgs)
         RunOrShowFailure("Stock check", Sub()
-                               Dim request As New StockCheckRequest With {.Lines = Parts()}
-                               Dim response As StockCheckResponse = Nothing
-                               RaiseEvent PlaceStockCheck(request, response)
-                               If response Is Nothing Then Return
-                               Dim enough As Integer = View.ShowStock(response.Lines)
-                               View.lblStatus.Text = String.Format("Stock check: {0} of {1} line(s) available in the quantity asked.", enough, request.Lines.Count)
-                           End Sub)
+                                            Dim request As New StockCheckRequest With {.Lines = Parts()}
+                                            Dim response As StockCheckResponse = Nothing
+                                            RaiseEvent PlaceStockCheck(request, response)
+                                            If response Is Nothing Then Return
+                                            Dim enough As Integer = View.ShowStock(response.Lines)
+                                            View.lblStatus.Text = String.Format("Stock check: {0} of {1} line(s) available in the quantity asked.", enough, request.Lines.Count)
+                                        End Sub)
     End Sub
 
     Private Sub Validate_Click(ByVal sender As Object, ByVal e As EventArgs)
         RunOrShowFailure("Validation", Sub()
-                              Dim response As ValidateOrderResponse = Nothing
-                              RaiseEvent ValidateOrder(New PlaceOrderRequest With {.Lines = Parts()}, response)
-                              If response Is Nothing Then Return
-                              View.lblStatus.Text = If(response.IsValid, "Order is valid. ", "Order is not valid. ") & response.Message
-                          End Sub)
+                                           Dim response As ValidateOrderResponse = Nothing
+                                           RaiseEvent ValidateOrder(New PlaceOrderRequest With {.Lines = Parts()}, response)
+                                           If response Is Nothing Then Return
+                                           View.lblStatus.Text = If(response.IsValid, "Order is valid. ", "Order is not valid. ") & response.Message
+                                       End Sub)
     End Sub
 
     Private Sub PlaceOrder_Click(ByVal sender As Object, ByVal e As EventArgs)
         RunOrShowFailure("Order", Sub()
-                         Dim response As PlaceOrderResponse = Nothing
-                         RaiseEvent PlaceOrderRequest(New PlaceOrderRequest With {.Lines = Parts()}, response)
-                         If response Is Nothing Then Return
-                         View.lblStatus.Text = String.Format("Order number: {0}. {1}", response.OrderNumber, response.Message)
-                     End Sub)
+                                      Dim response As PlaceOrderResponse = Nothing
+                                      RaiseEvent PlaceOrderRequest(New PlaceOrderRequest With {.Lines = Parts()}, response)
+                                      If response Is Nothing Then Return
+                                      View.lblStatus.Text = String.Format("Order number: {0}. {1}", response.OrderNumber, response.Message)
+                                  End Sub)
     End Sub
 End Class
